@@ -44,4 +44,15 @@ Namespace My
             End Get
         End Property
     End Class
+
+    'Gives My.Settings.
+    <Global.Microsoft.VisualBasic.HideModuleNameAttribute()> _
+    Friend Module MySettingsProperty
+
+        Friend ReadOnly Property Settings() As Global.MerlinViewer.My.MySettings
+            Get
+                Return Global.MerlinViewer.My.MySettings.Default
+            End Get
+        End Property
+    End Module
 End Namespace

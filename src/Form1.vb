@@ -516,6 +516,7 @@ Public Class Form1
 
       'Work out range of lod given (so can detect integer lod scores)...
       For iNumber = 0 To SNPs.GetUpperBound(0)
+        If SNPs(iNumber) Is Nothing Then Continue For
         ScoreHere = SNPs(iNumber).TheScore(Format)
         ' Both limits start at 0, so the range always includes 0. Because of the ElseIf, a value
         ' that raises the maximum is never tested against the minimum.
@@ -566,7 +567,7 @@ Public Class Form1
 
       'Work out the centi-Morgan scale
       ' crude method by going back to the last full number
-      FinalPosition = CInt(LastPlace.ToString.Substring(0, 3))
+      FinalPosition = CInt(Mid(LastPlace.ToString, 1, 3))
 
       'Need to remember whether the scale is still to be read as Morgans or centi-Morgans
       'This is really ugly. Need to cope with genomes of up to 300 cM and then
@@ -906,6 +907,7 @@ Public Class Form1
       'Check the file type from the file extension
       If fFileSave.Substring(fFileSave.Length - 4).ToLower = ".xls" Then
         'Export a tab delimited text file
+        obStream.WriteLine(SNP.WriteTitleLine)
         For lBestGuess = 0 To SNPScore.GetUpperBound(0)
 
           ' In the tab-delimited export both ends are included. A marker exactly at StartHere or

@@ -142,7 +142,7 @@ Public Class Viewer
         If s = "Cancel" Then Exit Sub
         If s = "" Then Exit Sub
         Try
-            btm.Save(s)
+            btm.Save(s, System.Drawing.Imaging.ImageFormat.Bmp)
         Catch ex As Exception
             MsgBox("Could not save the image file.", MsgBoxStyle.Information, "Error")
         End Try

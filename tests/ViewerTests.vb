@@ -1,9 +1,9 @@
 Public Class ViewerTests
     Private Shared Sub Drag(ByVal Window As Viewer, ByVal FromPlace As Single, ByVal ToPlace As Single)
         Dim Picture As PictureBox = Find(Of PictureBox)(Window, "p1")
-        For Each Step_ In {"OnMouseDown", "OnMouseMove", "OnMouseUp"}
-            Dim Place As Single = If(Step_ = "OnMouseDown", FromPlace, ToPlace)
-            GetType(Control).GetMethod(Step_, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(
+        For Each Happening In {"OnMouseDown", "OnMouseMove", "OnMouseUp"}
+            Dim Place As Single = If(Happening = "OnMouseDown", FromPlace, ToPlace)
+            GetType(Control).GetMethod(Happening, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(
                 Picture, New Object() {New MouseEventArgs(MouseButtons.Left, 1, CInt(Place * Window.Xscale + 40), 10, 0)})
         Next
     End Sub

@@ -620,6 +620,7 @@ Public Class Form1
         ' smaller font.
         iStep = 1
         'The screen is now too small so alter the font size
+        DrawFont.Dispose()
         DrawFont = New Font(FontFamily.GenericSerif, 5)
       End If
 
@@ -747,6 +748,8 @@ Public Class Form1
         Next 'For each SNP
       End If
 
+      DrawFont.Dispose()
+      pRedDashed.Dispose()
       ' Any exception during drawing returns -1 and leaves whatever was already drawn on g.
       DrawImage = 1
     Catch ex As System.Exception
@@ -909,6 +912,7 @@ Public Class Form1
         'Export a tab delimited text file
         obStream.WriteLine(SNP.WriteTitleLine)
         For lBestGuess = 0 To SNPScore.GetUpperBound(0)
+          If SNPScore(lBestGuess) Is Nothing Then Continue For
 
           ' In the tab-delimited export both ends are included. A marker exactly at StartHere or
           ' EndHere is written.
@@ -938,6 +942,7 @@ Public Class Form1
         ' In the HTML export both ends are excluded. A marker exactly at StartHere or EndHere is
         ' not written.
         For lBestGuess = 0 To SNPScore.GetUpperBound(0)
+          If SNPScore(lBestGuess) Is Nothing Then Continue For
 
           'If past the end then...
           If SNPScore(lBestGuess).Place >= EndHere Then Exit For

@@ -25,22 +25,28 @@ Public Class Viewer
             Exit Sub
         End If
         MouseIsDown = True
-        ' Lines are drawn on a copy so btm keeps the plain chart.
+        ' Lines are drawn on a copy so btm keeps the plain chart; the last drag's copy is disposed.
+        Dim Shown As Bitmap = btmWithLines
         btmWithLines = btm.Clone
         MouseStartsHere = e.X
         Dim g As Graphics = Graphics.FromImage(btmWithLines)
         g.DrawLine(Pens.Black, MouseStartsHere, 0, MouseStartsHere, p1.Height)
+        g.Dispose()
         p1.Image = btmWithLines
+        If Shown IsNot Nothing Then Shown.Dispose()
     End Sub
 
     Private Sub p1_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles p1.MouseMove
         If Not MouseIsDown Then Exit Sub
-        ' A fresh copy each move means only the two current lines show.
+        ' A fresh copy each move means only the two current lines show; the one it replaces is disposed.
+        Dim Shown As Bitmap = btmWithLines
         btmWithLines = btm.Clone
         Dim g As Graphics = Graphics.FromImage(btmWithLines)
         g.DrawLine(Pens.Black, MouseStartsHere, 0, MouseStartsHere, p1.Height - 20)
         g.DrawLine(Pens.Black, e.X, 0, e.X, p1.Height - 20)
+        g.Dispose()
         p1.Image = btmWithLines
+        Shown.Dispose()
     End Sub
 
     Private Sub p1_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles p1.MouseUp
@@ -96,9 +102,13 @@ Public Class Viewer
             ReSizeImage = False
         Else
             Timer1.Enabled = False
+            ' The old chart is disposed once NewImage has shown the new one.
+            Dim Shown As Bitmap = btm
+            g.Dispose()
             btm = New Bitmap(p1.Width, p1.Height, System.Drawing.Imaging.PixelFormat.Format32bppArgb)
             g = Graphics.FromImage(btm)
             RaiseEvent NewImage(g, p1.Width, p1.Height, Format, chkRedLines.Checked, UseMinimum)
+            Shown.Dispose()
             ' Old pixel positions no longer fit the new width, so the selection is reset to -1
             ' until the next drag.
             StartHere = -1

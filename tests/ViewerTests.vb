@@ -77,7 +77,11 @@ Public Class ViewerTests
                 Dim Width As Integer = Find(Of PictureBox)(ViewChart(Main), "p1").Width
                 Dim Window As Viewer = ViewChart(Main, Markers.Take(5).Concat({"1 rs118 " & (Width - 60)}).ToArray)
                 Assert.Equal(1, Window.Xscale)
+                Dim Pressed As Image = Nothing
+                AddHandler Find(Of PictureBox)(Window, "p1").MouseDown, Sub() Pressed = Chart(Window)
                 Drag(Window, 30, 20)
+                ' The copy with the line of the press is let go when the move draws a new one.
+                Assert.Throws(Of ArgumentException)(Function() Pressed.Width)
                 Dim Text As String = IO.Path.Combine(Folder, "range.xls")
                 Dim Page As String = IO.Path.Combine(Folder, "range.htm")
                 Replies.Enqueue(Text)
@@ -131,10 +135,18 @@ Public Class ViewerTests
     End Sub
 
     <Fact>
-    Sub ChartDrawsTheOtherMarkersAroundAPositionThatIsNotANumber()
+    Sub ChartAndSaveTakeTheOtherMarkersAroundAPositionThatIsNotANumber()
         Run(Sub()
                 Dim Window As Viewer = ViewChart(Start(), "1 rs10 10", "1 rs300 NA", "1 rs118 118")
                 Assert.True(HasDot(Window, 10, 1.0, -5, 3))
+                Drag(Window, 5, 120)
+                Replies.Enqueue(IO.Path.Combine(Folder, "range.xls"))
+                Click(Window, "bthSave")
+                Replies.Enqueue(IO.Path.Combine(Folder, "range.htm"))
+                Click(Window, "bthSave")
+                Assert.Equal({"Untrusted site"}, Captions)
+                Assert.Equal(3, IO.File.ReadAllLines(IO.Path.Combine(Folder, "range.xls")).Length)
+                Assert.EndsWith("</html>", IO.File.ReadAllText(IO.Path.Combine(Folder, "range.htm")).TrimEnd)
             End Sub)
     End Sub
 End Class

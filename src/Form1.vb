@@ -413,7 +413,7 @@ Public Class Form1
 
       'Sort the data according to the genomic locations
       Array.Sort(SNPs, PlaceSort)
-      ' From here on SNPs is in ascending Place order. DrawImage's axis length and ExportDate's
+      ' From here on SNPs is in ascending Place order. DrawImage's axis length and ExportData's
       ' early exit both depend on that order.
       ReadDataFile = 1
 
@@ -869,7 +869,7 @@ Public Class Form1
       StartFrom = TheScore
     End If
 
-    ExportDate(StartFrom, EndHere)
+    ExportData(StartFrom, EndHere)
 
   End Sub
 
@@ -880,7 +880,7 @@ Public Class Form1
   ''' <param name="StartHere">The centi-Morgan value where the data should start.</param>
   ''' <param name="EndHere">The centi-Morgan value where the data should stop.</param>
   ''' <remarks></remarks>
-  Private Sub ExportDate(ByVal StartHere As Single, _
+  Private Sub ExportData(ByVal StartHere As Single, _
                          ByVal EndHere As Single)
 
     ' Arrays are reference types, so this names the same array as SNPs rather than a copy.

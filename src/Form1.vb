@@ -336,18 +336,18 @@ Public Class Form1
   End Function
 
   ''' <summary>
-  ''' Read the results in the file <paramref name="ThissDataFile">ThisDataFile</paramref> which
+  ''' Read the results in the file <paramref name="ThisDataFile">ThisDataFile</paramref> which
   ''' contains some or all of the markers and the LOD data for each of the markers. Each of these
   ''' LOD scores is given to the relevant  SNP (which contains the name of the marker and it's 
   ''' place in the genome). The SNPs are then sorted into (genome) position order to help calculate 
   ''' smoothed LOD scores.
   ''' </summary>
-  ''' <param name="ThissDataFile">The name (and path) to the Merlin data file containing the LOD data
+  ''' <param name="ThisDataFile">The name (and path) to the Merlin data file containing the LOD data
   ''' for the markers.</param>
   ''' <returns><c>1</c> - Everything was read and sorted ok.<br></br>
   ''' <c>-1</c> - Something badly went wrong, the program needs to be rerun with different data.</returns>
   ''' <remarks></remarks>
-  Private Function ReadDataFile(ByVal ThissDataFile As String) As Integer
+  Private Function ReadDataFile(ByVal ThisDataFile As String) As Integer
 
     Dim obStream As System.IO.StreamReader
 
@@ -356,7 +356,7 @@ Public Class Form1
     'Read the data
     Try
 
-      obStream = New System.IO.StreamReader(ThissDataFile)
+      obStream = New System.IO.StreamReader(ThisDataFile)
 
       'Read the data and calculate it
       Dim strLine As String

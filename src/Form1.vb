@@ -466,7 +466,7 @@ Public Class Form1
     Dim FirstLODHere As Single
     Dim LastLODHere As Single
 
-    Dim StartHere As Single
+    Dim HorizontalSpacing As Single
     Dim VerticalSpacing As Single
     Dim ScoreOfTheDay As Single
     Dim iCount As Integer
@@ -508,11 +508,11 @@ Public Class Form1
 
 
       'Work out the horizontal scale
-      StartHere = (Width - 60) / LastPlace
+      HorizontalSpacing = (Width - 60) / LastPlace
       ' Xscale is pixels per unit of Place across the plot, which has a 40-pixel left margin and a
       ' 20-pixel right margin. For example, Width 660 and LastPlace 150 give 600 / 150 = 4 pixels
       ' per unit.
-      DataViewer.Xscale = StartHere
+      DataViewer.Xscale = HorizontalSpacing
 
       'Work out range of lod given (so can detect integer lod scores)...
       For iNumber = 0 To SNPs.GetUpperBound(0)
@@ -715,7 +715,7 @@ Public Class Form1
                 ' height, so the 3-pixel dot sits across it. Only scores at or above the axis
                 ' floor are drawn.
                 g.FillEllipse(Brushes.Black, _
-                                .Place * StartHere + 40, _
+                                .Place * HorizontalSpacing + 40, _
                                 Height - (ScoreOfTheDay * VerticalSpacing) - 21, 2, 3 _
                 )
               End If 'score > 0
@@ -738,7 +738,7 @@ Public Class Form1
                 ' This draws the same dot as the clamped branch, but scores below -2 keep their
                 ' true height.
                 g.FillEllipse(Brushes.Black, _
-                                .Place * StartHere + 40, _
+                                .Place * HorizontalSpacing + 40, _
                                 Height - (ScoreOfTheDay * VerticalSpacing) - 21, 2, 3 _
                 )
               End If

@@ -476,7 +476,7 @@ Public Class Form1
     Dim iMinLODGiven As Integer
     Dim pRedDashed As Pen
     Dim iNumber As Integer
-    Dim StartYes As Single
+    Dim LowestScore As Single
 
     Dim ScoreHere As Single
     Dim c As Integer
@@ -693,9 +693,9 @@ Public Class Form1
 
         'This is the lowest value that can be used when changing the scale to show <- 2 lods
         '(if the list is to be displayed)
-        StartYes = -2 - FirstLODHere
+        LowestScore = -2 - FirstLODHere
 
-        ' StartYes is the shifted position of -2. Any score below it is raised to it, so very low
+        ' LowestScore is the shifted position of -2. Any score below it is raised to it, so very low
         ' scores plot on the -2 line. For example, with a floor of -3 a score of -5 shifts to -2
         ' and is drawn at 1, the -2 level.
         For e = 0 To SNPs.GetUpperBound(0)
@@ -707,7 +707,7 @@ Public Class Form1
               ScoreOfTheDay = .TheScore(Format) - FirstLODHere
 
               'Enable the lod to display -21 to -15 as -15
-              If ScoreOfTheDay < StartYes Then ScoreOfTheDay = StartYes
+              If ScoreOfTheDay < LowestScore Then ScoreOfTheDay = LowestScore
 
               'only draw a dot if it is above zero...
               If ScoreOfTheDay >= 0 Then

@@ -854,7 +854,7 @@ Public Class Form1
                                   ByVal EndHere As Single) _
   Handles DataViewer.SaveData
 
-    Dim TheScore As Single
+    Dim ThePlace As Single
 
     'If either condition has no value (there is no place for the start / end of data then exit
     If StartFrom = -1 Or EndHere = -1 Then Exit Sub
@@ -864,9 +864,9 @@ Public Class Form1
     If StartFrom > EndHere Then
       ' The values are swapped so the export always runs from the smaller position to the larger,
       ' whichever end the user picked first.
-      TheScore = EndHere
+      ThePlace = EndHere
       EndHere = StartFrom
-      StartFrom = TheScore
+      StartFrom = ThePlace
     End If
 
     ExportData(StartFrom, EndHere)

@@ -883,9 +883,6 @@ Public Class Form1
   Private Sub ExportData(ByVal StartHere As Single, _
                          ByVal EndHere As Single)
 
-    ' Arrays are reference types, so this names the same array as SNPs rather than a copy.
-    Dim SNPScore() As SNP = SNPs
-
     Dim lBestGuess As Integer
     Dim fFileSave As String
 
@@ -911,14 +908,14 @@ Public Class Form1
       If fFileSave.Substring(fFileSave.Length - 4).ToLower = ".xls" Then
         'Export a tab delimited text file
         obStream.WriteLine(SNP.WriteTitleLine)
-        For lBestGuess = 0 To SNPScore.GetUpperBound(0)
-          If SNPScore(lBestGuess) Is Nothing Then Continue For
+        For lBestGuess = 0 To SNPs.GetUpperBound(0)
+          If SNPs(lBestGuess) Is Nothing Then Continue For
 
           ' In the tab-delimited export both ends are included. A marker exactly at StartHere or
           ' EndHere is written.
-          If SNPScore(lBestGuess).Place >= StartHere AndAlso SNPScore(lBestGuess).Place <= EndHere Then
-            obStream.WriteLine(SNPScore(lBestGuess).WriteTextLine)
-          ElseIf SNPScore(lBestGuess).Place > EndHere Then
+          If SNPs(lBestGuess).Place >= StartHere AndAlso SNPs(lBestGuess).Place <= EndHere Then
+            obStream.WriteLine(SNPs(lBestGuess).WriteTextLine)
+          ElseIf SNPs(lBestGuess).Place > EndHere Then
             ' This early exit is only correct because SNPs is sorted by Place. Exit Sub inside the
             ' Try still runs the Finally, so the file is closed.
             Exit Sub
@@ -936,20 +933,20 @@ Public Class Form1
         obStream.WriteLine("<table cellpadding='5'>")
 
         'Write the titles in
-        obStream.WriteLine(SNPScore(0).WriteHTMLTitle)
+        obStream.WriteLine(SNPs(0).WriteHTMLTitle)
 
 
         ' In the HTML export both ends are excluded. A marker exactly at StartHere or EndHere is
         ' not written.
-        For lBestGuess = 0 To SNPScore.GetUpperBound(0)
-          If SNPScore(lBestGuess) Is Nothing Then Continue For
+        For lBestGuess = 0 To SNPs.GetUpperBound(0)
+          If SNPs(lBestGuess) Is Nothing Then Continue For
 
           'If past the end then...
-          If SNPScore(lBestGuess).Place >= EndHere Then Exit For
+          If SNPs(lBestGuess).Place >= EndHere Then Exit For
 
           'If after the start...
-          If SNPScore(lBestGuess).Place > StartHere Then
-            obStream.WriteLine(SNPScore(lBestGuess).WriteHTMLLine)
+          If SNPs(lBestGuess).Place > StartHere Then
+            obStream.WriteLine(SNPs(lBestGuess).WriteHTMLLine)
           End If
 
         Next

@@ -883,7 +883,7 @@ Public Class Form1
   Private Sub ExportData(ByVal StartHere As Single, _
                          ByVal EndHere As Single)
 
-    Dim lBestGuess As Integer
+    Dim lMarker As Integer
     Dim fFileSave As String
 
     'Find out the file the results are to be written to
@@ -908,14 +908,14 @@ Public Class Form1
       If fFileSave.Substring(fFileSave.Length - 4).ToLower = ".xls" Then
         'Export a tab delimited text file
         obStream.WriteLine(SNP.WriteTitleLine)
-        For lBestGuess = 0 To SNPs.GetUpperBound(0)
-          If SNPs(lBestGuess) Is Nothing Then Continue For
+        For lMarker = 0 To SNPs.GetUpperBound(0)
+          If SNPs(lMarker) Is Nothing Then Continue For
 
           ' In the tab-delimited export both ends are included. A marker exactly at StartHere or
           ' EndHere is written.
-          If SNPs(lBestGuess).Place >= StartHere AndAlso SNPs(lBestGuess).Place <= EndHere Then
-            obStream.WriteLine(SNPs(lBestGuess).WriteTextLine)
-          ElseIf SNPs(lBestGuess).Place > EndHere Then
+          If SNPs(lMarker).Place >= StartHere AndAlso SNPs(lMarker).Place <= EndHere Then
+            obStream.WriteLine(SNPs(lMarker).WriteTextLine)
+          ElseIf SNPs(lMarker).Place > EndHere Then
             ' This early exit is only correct because SNPs is sorted by Place. Exit Sub inside the
             ' Try still runs the Finally, so the file is closed.
             Exit Sub
@@ -938,15 +938,15 @@ Public Class Form1
 
         ' In the HTML export both ends are excluded. A marker exactly at StartHere or EndHere is
         ' not written.
-        For lBestGuess = 0 To SNPs.GetUpperBound(0)
-          If SNPs(lBestGuess) Is Nothing Then Continue For
+        For lMarker = 0 To SNPs.GetUpperBound(0)
+          If SNPs(lMarker) Is Nothing Then Continue For
 
           'If past the end then...
-          If SNPs(lBestGuess).Place >= EndHere Then Exit For
+          If SNPs(lMarker).Place >= EndHere Then Exit For
 
           'If after the start...
-          If SNPs(lBestGuess).Place > StartHere Then
-            obStream.WriteLine(SNPs(lBestGuess).WriteHTMLLine)
+          If SNPs(lMarker).Place > StartHere Then
+            obStream.WriteLine(SNPs(lMarker).WriteHTMLLine)
           End If
 
         Next

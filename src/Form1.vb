@@ -385,7 +385,7 @@ Public Class Form1
               ' BinarySearch needs SNPs to still be in NameSort order. It returns a negative
               ' number when the name is absent, so score lines for markers that are not in the map
               ' are ignored. The name is the first 15 characters, trimmed.
-              lPosition = Array.BinarySearch(SNPs, strLine.Substring(0, 15).Trim, NameSearch)
+              lPosition = Array.BinarySearch(SNPs, strSNName, NameSearch)
 
               If lPosition > -1 Then SNPs(lPosition).SetScore(strLine)
 

@@ -97,7 +97,7 @@ Public Class SNP
                 Return myLOD
             Case Else
                 ' Only reached for a value outside the enum, and returns 0.
-                Return CType(Nothing, Single)
+                Return 0
         End Select
     End Function
     ReadOnly Property LOD() As Single

@@ -34,7 +34,7 @@ Partial Class Viewer
         Me.Label2 = New System.Windows.Forms.Label
         Me.chkRedLines = New System.Windows.Forms.CheckBox
         Me.chkUseMinimum = New System.Windows.Forms.CheckBox
-        Me.bthSave = New System.Windows.Forms.Button
+        Me.btnSave = New System.Windows.Forms.Button
         Me.GroupBox1.SuspendLayout()
         CType(Me.p1, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
@@ -141,22 +141,22 @@ Partial Class Viewer
         Me.chkUseMinimum.Text = "-2 cutoff"
         Me.chkUseMinimum.UseVisualStyleBackColor = True
         '
-        'bthSave
+        'btnSave
         '
-        Me.bthSave.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
-        Me.bthSave.Location = New System.Drawing.Point(258, 244)
-        Me.bthSave.Name = "bthSave"
-        Me.bthSave.Size = New System.Drawing.Size(75, 23)
-        Me.bthSave.TabIndex = 10
-        Me.bthSave.Text = "Save"
-        Me.bthSave.UseVisualStyleBackColor = True
+        Me.btnSave.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
+        Me.btnSave.Location = New System.Drawing.Point(258, 244)
+        Me.btnSave.Name = "btnSave"
+        Me.btnSave.Size = New System.Drawing.Size(75, 23)
+        Me.btnSave.TabIndex = 10
+        Me.btnSave.Text = "Save"
+        Me.btnSave.UseVisualStyleBackColor = True
         '
         'Viewer
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(680, 279)
-        Me.Controls.Add(Me.bthSave)
+        Me.Controls.Add(Me.btnSave)
         Me.Controls.Add(Me.chkUseMinimum)
         Me.Controls.Add(Me.chkRedLines)
         Me.Controls.Add(Me.Label2)
@@ -185,5 +185,5 @@ Partial Class Viewer
     Friend WithEvents Label2 As System.Windows.Forms.Label
     Friend WithEvents chkRedLines As System.Windows.Forms.CheckBox
     Friend WithEvents chkUseMinimum As System.Windows.Forms.CheckBox
-    Friend WithEvents bthSave As System.Windows.Forms.Button
+    Friend WithEvents btnSave As System.Windows.Forms.Button
 End Class

@@ -163,7 +163,7 @@ Public Class Viewer
         RaiseEvent NewImage(g, p1.Width, p1.Height, Format, chkRedLines.Checked, UseMinimum)
     End Sub
 
-    Private Sub bthSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles bthSave.Click
+    Private Sub btnSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSave.Click
         ' Sends -1 for both values if no drag has happened since the last rebuild; StartFrom can
         ' be larger than EndHere if the drag went left.
         RaiseEvent SaveData(StartHere, EndHere)
